@@ -1,0 +1,139 @@
+Imports System.Data.SqlClient
+''' <summary>
+''' Register page for managers. Nomina is the key used to find a row for update and delete, so it
+''' must be unique.
+''' </summary>
+Public Class Directivos
+    Inherits System.Web.UI.Page
+
+    Public Function GetConnectionString() As String
+        Return "Data Source=dbserver.example; Initial Catalog=Temp6; User Id=sa; Password=<password>; TrustServerCertificate=True;"
+    End Function
+
+    ''' <summary>
+    ''' Clears only the textboxes; the state, municipality and locality lists keep their current
+    ''' selection.
+    ''' </summary>
+    Public Sub Limpiar()
+        txt_no.Text = ""
+        txt_nom.Text = ""
+        txt_ap.Text = ""
+        txt_am.Text = ""
+        txt_rfc.Text = ""
+        txt_curp.Text = ""
+        txt_sex.Text = ""
+    End Sub
+
+    Protected Sub Bt_agregar_Click(sender As Object, e As EventArgs) Handles Bt_agregar.Click
+        Try
+            Dim cn As SqlConnection
+            Dim cmd As New SqlCommand
+            Dim consulta As String
+
+            cn = New SqlConnection(GetConnectionString)
+            cn.Open()
+
+            consulta = "INSERT INTO [dbo].[Directivos] ([Nomina],[Nombre],[APaterno],[AMaterno],[RFC],[CURP],[Sexo],[clv_estado],[clv_municipio],[clv_localidad]) VALUES(@nomina, @nombre, @aPaterno, @aMaterno, @rfc, @curp, @sexo, @clvEstado, @clvMunicipio, @clvLocalidad)"
+            cmd.CommandText = consulta
+            cmd.Connection = cn
+
+            cmd.Parameters.AddWithValue("@nomina", txt_no.Text)
+            cmd.Parameters.AddWithValue("@nombre", txt_nom.Text)
+            cmd.Parameters.AddWithValue("@aPaterno", txt_ap.Text)
+            cmd.Parameters.AddWithValue("@aMaterno", txt_am.Text)
+            cmd.Parameters.AddWithValue("@rfc", txt_rfc.Text)
+            cmd.Parameters.AddWithValue("@curp", txt_curp.Text)
+            cmd.Parameters.AddWithValue("@sexo", txt_sex.Text)
+            ' If a list has no items, SelectedValue is an empty string, and that value is stored
+            ' as it is.
+            cmd.Parameters.AddWithValue("@clvEstado", ddl_estados.SelectedValue.ToString)
+            cmd.Parameters.AddWithValue("@clvMunicipio", ddl_municipios.SelectedValue.ToString)
+            cmd.Parameters.AddWithValue("@clvLocalidad", ddl_localidades.SelectedValue.ToString)
+            cmd.ExecuteNonQuery()
+
+            cn.Close()
+            Limpiar()
+
+            ' Rebinds the grid after the write so it shows the new row.
+            GV_directivos.DataBind()
+            SqlDataSourceDirectivosEdoMunLoc.DataBind()
+
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Protected Sub Bt_modificar_Click(sender As Object, e As EventArgs) Handles Bt_modificar.Click
+        Try
+            Dim consulta As String
+            Using cn As New SqlConnection(GetConnectionString)
+                cn.Open()
+
+                ' Nomina is only matched, never set, so a payroll number cannot be changed here.
+                ' If no row has that Nomina, zero rows are updated and no error is raised.
+                consulta = "UPDATE [dbo].[Directivos] SET [Nombre] = @nombre, [APaterno] = @aPaterno, [AMaterno] = @aMaterno, [RFC] = @rfc, [CURP] = @curp, [Sexo] = @sexo, [clv_estado] = @clvEstado, [clv_municipio] = @clvMunicipio, [clv_localidad] = @clvLocalidad WHERE [Nomina] = @nomina"
+                Using cmd As New SqlCommand(consulta, cn)
+                    cmd.Parameters.AddWithValue("@nomina", txt_no.Text)
+                    cmd.Parameters.AddWithValue("@nombre", txt_nom.Text)
+                    cmd.Parameters.AddWithValue("@aPaterno", txt_ap.Text)
+                    cmd.Parameters.AddWithValue("@aMaterno", txt_am.Text)
+                    cmd.Parameters.AddWithValue("@rfc", txt_rfc.Text)
+                    cmd.Parameters.AddWithValue("@curp", txt_curp.Text)
+                    cmd.Parameters.AddWithValue("@sexo", txt_sex.Text)
+                    cmd.Parameters.AddWithValue("@clvEstado", ddl_estados.SelectedValue.ToString)
+                    cmd.Parameters.AddWithValue("@clvMunicipio", ddl_municipios.SelectedValue.ToString)
+                    cmd.Parameters.AddWithValue("@clvLocalidad", ddl_localidades.SelectedValue.ToString)
+
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+            Limpiar()
+
+            GV_directivos.DataBind()
+            SqlDataSourceDirectivosEdoMunLoc.DataBind()
+
+        Catch ex As Exception
+        End Try
+    End Sub
+
+
+    Protected Sub GV_directivos_SelectedIndexChanged(sender As Object, e As EventArgs) Handles GV_directivos.SelectedIndexChanged
+        ' Fields start at cell 1, following the grid's column order. Cell text is the rendered
+        ' HTML, so an empty value arrives as &nbsp;.
+        txt_no.Text = GV_directivos.SelectedRow.Cells(1).Text
+        txt_nom.Text = GV_directivos.SelectedRow.Cells(2).Text
+        txt_ap.Text = GV_directivos.SelectedRow.Cells(3).Text
+        txt_am.Text = GV_directivos.SelectedRow.Cells(4).Text
+        txt_rfc.Text = GV_directivos.SelectedRow.Cells(5).Text
+        txt_curp.Text = GV_directivos.SelectedRow.Cells(6).Text
+        txt_sex.Text = GV_directivos.SelectedRow.Cells(7).Text
+    End Sub
+
+    ''' <summary>
+    ''' Deletes by the Nomina in the textbox, not by the selected grid row. If nothing matches, zero
+    ''' rows are removed.
+    ''' </summary>
+    Protected Sub Bt_eliminar_Click(sender As Object, e As EventArgs) Handles Bt_eliminar.Click
+        Try
+            Dim consulta As String
+            Using cn As New SqlConnection(GetConnectionString)
+                cn.Open()
+
+                consulta = "DELETE FROM [dbo].[Directivos] WHERE [Nomina] = @nomina"
+                Using cmd As New SqlCommand(consulta, cn)
+                    cmd.Parameters.AddWithValue("@nomina", txt_no.Text)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+            Limpiar()
+
+            GV_directivos.DataBind()
+            SqlDataSourceDirectivosEdoMunLoc.DataBind()
+
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+End Class
