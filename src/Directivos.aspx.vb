@@ -7,7 +7,7 @@ Public Class Directivos
     Inherits System.Web.UI.Page
 
     Public Function GetConnectionString() As String
-        Return "Data Source=dbserver.example; Initial Catalog=Temp6; User Id=sa; Password=<password>; TrustServerCertificate=True;"
+        Return ConfigurationManager.ConnectionStrings("DefaultConnection").ConnectionString
     End Function
 
     ''' <summary>
