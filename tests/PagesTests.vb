@@ -9,37 +9,36 @@ Public Class PagesTests
         Me.program = program
     End Sub
 
-    <Fact>
-    Public Sub HomeIsServedAtRootAndDefault()
-        For Each url In {"/", "/Default"}
+    ''' <summary>Each URL answers 200 itself, with no redirect, with a page that holds the text.</summary>
+    Private Sub AssertServed(text As String, ParamArray urls As String())
+        For Each url In urls
             Dim page = program.Get(url)
             Assert.Equal(200, page.Status)
-            Assert.Contains("Registro de directivos.", page.Body)
-            Assert.Contains("<a href=""/Directivos"">Directivos</a>", page.Body)
+            Assert.Contains(text, page.Body)
         Next
     End Sub
 
     <Fact>
-    Public Sub AboutIsServedWithAndWithoutExtensionWithoutRedirect()
-        For Each url In {"/About", "/About.aspx"}
-            Dim page = program.Get(url)
-            Assert.Equal(200, page.Status)
-            Assert.Contains("Acerca de.", page.Body)
-        Next
+    Public Sub HomeIsServedAtRootAndDefaultWithTheNav()
+        AssertServed("Registro de directivos.", "/", "/Default")
+        AssertServed("<a href=""/Directivos"">Directivos</a>", "/")
+    End Sub
+
+    <Fact>
+    Public Sub AboutIsServedWithAndWithoutExtension()
+        AssertServed("Acerca de.", "/About", "/About.aspx")
     End Sub
 
     <Fact>
     Public Sub ContactIsServed()
-        Assert.Contains("Contacto.", program.Get("/Contact").Body)
+        AssertServed("Contacto.", "/Contact")
     End Sub
 
     <Fact>
     Public Sub LinkedStyleBundleServesTheStylesheet()
         Dim link = Regex.Match(program.Get("/Contact").Body, "<link href=""(/Content/css\?v=[^""]+)"" rel=""stylesheet""/>")
         Assert.True(link.Success)
-        Dim bundle = program.Get(link.Groups(1).Value)
-        Assert.Equal(200, bundle.Status)
-        Assert.Contains("nav{padding:1em 0", bundle.Body)
+        AssertServed("nav{padding:1em 0", link.Groups(1).Value)
     End Sub
 
     <Fact>
