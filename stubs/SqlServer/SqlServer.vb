@@ -35,7 +35,8 @@ Module SqlServer
                 Dim message As New MemoryStream(), header As Byte()
                 Do
                     header = ReadBytes(stream, 8)
-                    message.Write(ReadBytes(stream, header(2) * 256 + header(3) - 8), 0, header(2) * 256 + header(3) - 8)
+                    Dim size = header(2) * 256 + header(3) - 8
+                    message.Write(ReadBytes(stream, size), 0, size)
                 Loop Until (header(1) And 1) = 1
                 message.Position = 0
                 Dim request As New BinaryReader(message), reply As New BinaryWriter(New MemoryStream())
