@@ -31,27 +31,29 @@ Public Class Directivos
             Dim consulta As String
 
             cn = New SqlConnection(GetConnectionString)
-            cn.Open()
+            Using cn
+                cn.Open()
 
-            consulta = "INSERT INTO [dbo].[Directivos] ([Nomina],[Nombre],[APaterno],[AMaterno],[RFC],[CURP],[Sexo],[clv_estado],[clv_municipio],[clv_localidad]) VALUES(@nomina, @nombre, @aPaterno, @aMaterno, @rfc, @curp, @sexo, @clvEstado, @clvMunicipio, @clvLocalidad)"
-            cmd.CommandText = consulta
-            cmd.Connection = cn
+                consulta = "INSERT INTO [dbo].[Directivos] ([Nomina],[Nombre],[APaterno],[AMaterno],[RFC],[CURP],[Sexo],[clv_estado],[clv_municipio],[clv_localidad]) VALUES(@nomina, @nombre, @aPaterno, @aMaterno, @rfc, @curp, @sexo, @clvEstado, @clvMunicipio, @clvLocalidad)"
+                cmd.CommandText = consulta
+                cmd.Connection = cn
 
-            cmd.Parameters.AddWithValue("@nomina", txt_no.Text)
-            cmd.Parameters.AddWithValue("@nombre", txt_nom.Text)
-            cmd.Parameters.AddWithValue("@aPaterno", txt_ap.Text)
-            cmd.Parameters.AddWithValue("@aMaterno", txt_am.Text)
-            cmd.Parameters.AddWithValue("@rfc", txt_rfc.Text)
-            cmd.Parameters.AddWithValue("@curp", txt_curp.Text)
-            cmd.Parameters.AddWithValue("@sexo", txt_sex.Text)
-            ' If a list has no items, SelectedValue is an empty string, and that value is stored
-            ' as it is.
-            cmd.Parameters.AddWithValue("@clvEstado", ddl_estados.SelectedValue.ToString)
-            cmd.Parameters.AddWithValue("@clvMunicipio", ddl_municipios.SelectedValue.ToString)
-            cmd.Parameters.AddWithValue("@clvLocalidad", ddl_localidades.SelectedValue.ToString)
-            cmd.ExecuteNonQuery()
+                cmd.Parameters.AddWithValue("@nomina", txt_no.Text)
+                cmd.Parameters.AddWithValue("@nombre", txt_nom.Text)
+                cmd.Parameters.AddWithValue("@aPaterno", txt_ap.Text)
+                cmd.Parameters.AddWithValue("@aMaterno", txt_am.Text)
+                cmd.Parameters.AddWithValue("@rfc", txt_rfc.Text)
+                cmd.Parameters.AddWithValue("@curp", txt_curp.Text)
+                cmd.Parameters.AddWithValue("@sexo", txt_sex.Text)
+                ' If a list has no items, SelectedValue is an empty string, and that value is stored
+                ' as it is.
+                cmd.Parameters.AddWithValue("@clvEstado", ddl_estados.SelectedValue.ToString)
+                cmd.Parameters.AddWithValue("@clvMunicipio", ddl_municipios.SelectedValue.ToString)
+                cmd.Parameters.AddWithValue("@clvLocalidad", ddl_localidades.SelectedValue.ToString)
+                cmd.ExecuteNonQuery()
 
-            cn.Close()
+                cn.Close()
+            End Using
             Limpiar()
 
             ' Rebinds the grid after the write so it shows the new row.
@@ -59,6 +61,7 @@ Public Class Directivos
             SqlDataSourceDirectivosEdoMunLoc.DataBind()
 
         Catch ex As Exception
+            ClientScript.RegisterStartupScript(Me.GetType(), "error", "alert(" & HttpUtility.JavaScriptStringEncode(ex.Message, True) & ");", True)
         End Try
     End Sub
 
@@ -92,20 +95,21 @@ Public Class Directivos
             SqlDataSourceDirectivosEdoMunLoc.DataBind()
 
         Catch ex As Exception
+            ClientScript.RegisterStartupScript(Me.GetType(), "error", "alert(" & HttpUtility.JavaScriptStringEncode(ex.Message, True) & ");", True)
         End Try
     End Sub
 
 
     Protected Sub GV_directivos_SelectedIndexChanged(sender As Object, e As EventArgs) Handles GV_directivos.SelectedIndexChanged
         ' Fields start at cell 1, following the grid's column order. Cell text is the rendered
-        ' HTML, so an empty value arrives as &nbsp;.
-        txt_no.Text = GV_directivos.SelectedRow.Cells(1).Text
-        txt_nom.Text = GV_directivos.SelectedRow.Cells(2).Text
-        txt_ap.Text = GV_directivos.SelectedRow.Cells(3).Text
-        txt_am.Text = GV_directivos.SelectedRow.Cells(4).Text
-        txt_rfc.Text = GV_directivos.SelectedRow.Cells(5).Text
-        txt_curp.Text = GV_directivos.SelectedRow.Cells(6).Text
-        txt_sex.Text = GV_directivos.SelectedRow.Cells(7).Text
+        ' HTML, so it is decoded, and an empty value, which arrives as &nbsp;, becomes empty.
+        txt_no.Text = Server.HtmlDecode(GV_directivos.SelectedRow.Cells(1).Text.Replace("&nbsp;", ""))
+        txt_nom.Text = Server.HtmlDecode(GV_directivos.SelectedRow.Cells(2).Text.Replace("&nbsp;", ""))
+        txt_ap.Text = Server.HtmlDecode(GV_directivos.SelectedRow.Cells(3).Text.Replace("&nbsp;", ""))
+        txt_am.Text = Server.HtmlDecode(GV_directivos.SelectedRow.Cells(4).Text.Replace("&nbsp;", ""))
+        txt_rfc.Text = Server.HtmlDecode(GV_directivos.SelectedRow.Cells(5).Text.Replace("&nbsp;", ""))
+        txt_curp.Text = Server.HtmlDecode(GV_directivos.SelectedRow.Cells(6).Text.Replace("&nbsp;", ""))
+        txt_sex.Text = Server.HtmlDecode(GV_directivos.SelectedRow.Cells(7).Text.Replace("&nbsp;", ""))
     End Sub
 
     ''' <summary>
@@ -130,6 +134,7 @@ Public Class Directivos
             SqlDataSourceDirectivosEdoMunLoc.DataBind()
 
         Catch ex As Exception
+            ClientScript.RegisterStartupScript(Me.GetType(), "error", "alert(" & HttpUtility.JavaScriptStringEncode(ex.Message, True) & ");", True)
         End Try
     End Sub
 

@@ -88,13 +88,14 @@ Public Class DirectivosTests
         Assert.Equal(before, Rows().Count)
         Assert.Equal("Ana", Row("add1")(2))
         Assert.Equal("Otra", Field("txt_nom"))
+        Assert.Contains("alert(", html)
     End Sub
 
     <Fact>
-    Public Sub SelectFillsTheTextBoxesFromTheRow()
-        Add("sel1", "Luz")
+    Public Sub SelectFillsTheTextBoxesFromTheRowAsStored()
+        Post("txt_no=sel1", "txt_nom=Begoña & Cía", "txt_ap=Ruiz", "txt_rfc=RUPA800101AB1", "txt_curp=RUPA800101MJCZZN09", "txt_sex=M", "Bt_agregar=Agregar")
         Post("__EVENTTARGET=" & Prefix & "GV_directivos", "__EVENTARGUMENT=Select$" & Rows().FindIndex(Function(cells) cells(1) = "sel1"))
-        Assert.Equal({"sel1", "Luz", "Ruiz", "Paz", "RUPA800101AB1", "RUPA800101MJCZZN09", "M"},
+        Assert.Equal({"sel1", "Begoña & Cía", "Ruiz", "", "RUPA800101AB1", "RUPA800101MJCZZN09", "M"},
                      {"txt_no", "txt_nom", "txt_ap", "txt_am", "txt_rfc", "txt_curp", "txt_sex"}.Select(AddressOf Field))
     End Sub
 
