@@ -47,9 +47,9 @@ Public Class Directivos
                 cmd.Parameters.AddWithValue("@sexo", txt_sex.Text)
                 ' If a list has no items, SelectedValue is an empty string, and that value is stored
                 ' as it is.
-                cmd.Parameters.AddWithValue("@clvEstado", ddl_estados.SelectedValue.ToString)
-                cmd.Parameters.AddWithValue("@clvMunicipio", ddl_municipios.SelectedValue.ToString)
-                cmd.Parameters.AddWithValue("@clvLocalidad", ddl_localidades.SelectedValue.ToString)
+                cmd.Parameters.AddWithValue("@clvEstado", ddl_estados.SelectedValue)
+                cmd.Parameters.AddWithValue("@clvMunicipio", ddl_municipios.SelectedValue)
+                cmd.Parameters.AddWithValue("@clvLocalidad", ddl_localidades.SelectedValue)
                 cmd.ExecuteNonQuery()
 
                 cn.Close()
@@ -82,9 +82,9 @@ Public Class Directivos
                     cmd.Parameters.AddWithValue("@rfc", txt_rfc.Text)
                     cmd.Parameters.AddWithValue("@curp", txt_curp.Text)
                     cmd.Parameters.AddWithValue("@sexo", txt_sex.Text)
-                    cmd.Parameters.AddWithValue("@clvEstado", ddl_estados.SelectedValue.ToString)
-                    cmd.Parameters.AddWithValue("@clvMunicipio", ddl_municipios.SelectedValue.ToString)
-                    cmd.Parameters.AddWithValue("@clvLocalidad", ddl_localidades.SelectedValue.ToString)
+                    cmd.Parameters.AddWithValue("@clvEstado", ddl_estados.SelectedValue)
+                    cmd.Parameters.AddWithValue("@clvMunicipio", ddl_municipios.SelectedValue)
+                    cmd.Parameters.AddWithValue("@clvLocalidad", ddl_localidades.SelectedValue)
 
                     cmd.ExecuteNonQuery()
                 End Using
